@@ -11,6 +11,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()> _
 Public Class theatre_theatrenewpatientregistration_aspx
     Inherits Global.PharmacyStore_TheatreNewPatientRegistration
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' These are shared across all instances and requests, not per page.
