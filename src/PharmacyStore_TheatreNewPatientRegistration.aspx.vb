@@ -100,12 +100,6 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
                 Exit Sub
             End If
 
-            ' Both register buttons stay disabled from here on. They are re-enabled only when the
-            ' save returns False, so a duplicate popup, an invalid date or an exception leaves
-            ' them disabled.
-            btnRegistration.Disabled = True
-            btnRegister.Disabled = True
-
             Dim Rbll As New RegistrationBLL
             Dim PtD As New PatientDto
 
@@ -125,8 +119,13 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
                 txtDOB.Focus()
                 Exit Sub
             End If
-            ' Text that is not a number makes CInt throw. The Catch below then logs it and the
-            ' patient is not saved.
+            ' Both register buttons stay disabled from here on. They are re-enabled when the save
+            ' returns False or an exception is caught, so only a duplicate popup or a saved patient
+            ' leaves them disabled.
+            btnRegistration.Disabled = True
+            btnRegister.Disabled = True
+            ' Text that is not a number makes CInt throw. The Catch below then logs it, tells the
+            ' user and the patient is not saved.
             PtD.DayAge = CInt(txtAgeDays.Value)
             PtD.MonthAge = CInt(txtAgeMonths.Value)
             PtD.YearAge = CInt(txtAgeYears.Value)
@@ -187,6 +186,9 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
 
         Catch ex As Exception
             _genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
+            _genFun.RunScript(Me, "ShowError('Error','Failed to save data')", False)
+            btnRegistration.Disabled = False
+            btnRegister.Disabled = False
         End Try
     End Sub
     Private Sub ClearPatientDetails()
@@ -210,45 +212,58 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
     End Sub
 
     ''' <summary>
-    ''' This builds the same DTO without any of the checks above. It relies on the fields having
-    ''' passed btnRegistration_ServerClick before the duplicate popup appeared.
+    ''' This builds the same DTO with only the date of birth checked again. It relies on the other
+    ''' fields having passed btnRegistration_ServerClick before the duplicate popup appeared.
     ''' </summary>
     Protected Sub btnContinueReg_ServerClick(sender As Object, e As System.EventArgs) Handles btnContinueReg.ServerClick
-        Dim Rbll As New RegistrationBLL
-        Dim PtD As New PatientDto
+        Try
+            Dim Rbll As New RegistrationBLL
+            Dim PtD As New PatientDto
 
-        PtD.PtFullName = txtFirstName.Value
-        PtD.PtFirstName = txtFirstName.Value
-        PtD.SalutationCode = cmbtitle.SelectedValue
-        PtD.PtGender = cmbGender.SelectedValue
-        _genFun.ConvertToDate(txtDOB.Value.Trim(), PtD.PtDOB, "dd/MM/yyyy")
-        PtD.DayAge = CInt(txtAgeDays.Value)
-        PtD.MonthAge = CInt(txtAgeMonths.Value)
-        PtD.YearAge = CInt(txtAgeYears.Value)
-        PtD.PrAdd1 = txtAdd1.Value
-        PtD.PtMobile = txtMobile.Value
-        PtD.mhcode = Session("HoCode")
-        PtD.Ptc_Ent = "N"
-
-        Dim result = New Object
-        result = New Object
-
-        result = Rbll.SaveERPatient(PtD)
-        If TypeOf result Is String Then
-            If result.ToString().Trim().Length > 0 Then
-                hidPatNo.Value = result.ToString().Trim()
-                _genFun.RunScript(Me, "ShowError('Info','Data saved successfully');", False)
-                hidDataSavedFlag.Value = "Y"
-            End If
-        ElseIf TypeOf result Is Boolean Then
-
-            If Not result Then
-
-                _genFun.RunScript(Me, "ShowError('Error','Failed to save data')", False)
+            PtD.PtFullName = txtFirstName.Value
+            PtD.PtFirstName = txtFirstName.Value
+            PtD.SalutationCode = cmbtitle.SelectedValue
+            PtD.PtGender = cmbGender.SelectedValue
+            If _genFun.ConvertToDate(txtDOB.Value.Trim(), PtD.PtDOB, "dd/MM/yyyy") = False Then
+                _genFun.RunScript(Me, "ShowError('Warning','Invalid date of birth');", False)
                 btnRegistration.Disabled = False
                 btnRegister.Disabled = False
+                txtDOB.Focus()
+                Exit Sub
             End If
+            PtD.DayAge = CInt(txtAgeDays.Value)
+            PtD.MonthAge = CInt(txtAgeMonths.Value)
+            PtD.YearAge = CInt(txtAgeYears.Value)
+            PtD.PrAdd1 = txtAdd1.Value
+            PtD.PtMobile = txtMobile.Value
+            PtD.mhcode = Session("HoCode")
+            PtD.Ptc_Ent = "N"
 
-        End If
+            Dim result = New Object
+            result = New Object
+
+            result = Rbll.SaveERPatient(PtD)
+            If TypeOf result Is String Then
+                If result.ToString().Trim().Length > 0 Then
+                    hidPatNo.Value = result.ToString().Trim()
+                    _genFun.RunScript(Me, "ShowError('Info','Data saved successfully');", False)
+                    hidDataSavedFlag.Value = "Y"
+                End If
+            ElseIf TypeOf result Is Boolean Then
+
+                If Not result Then
+
+                    _genFun.RunScript(Me, "ShowError('Error','Failed to save data')", False)
+                    btnRegistration.Disabled = False
+                    btnRegister.Disabled = False
+                End If
+
+            End If
+        Catch ex As Exception
+            _genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
+            _genFun.RunScript(Me, "ShowError('Error','Failed to save data')", False)
+            btnRegistration.Disabled = False
+            btnRegister.Disabled = False
+        End Try
     End Sub
 End Class

@@ -77,6 +77,7 @@ Public Class RegistrationTests
         browser.Open()
         browser.Post(Site.Patient(name, dob))
         Assert.Contains("ShowError('Warning','" & message & "');", browser.Html)
+        Assert.DoesNotMatch("id=""btnRegister""[^>]*disabled", browser.Html)
         Assert.Empty(Site.Stored(name))
     End Sub
 
@@ -90,6 +91,8 @@ Public Class RegistrationTests
         patient("txtAgeDays") = "ten"
         browser.Post(patient)
         Assert.Contains("Method : btnRegistration_ServerClick , Exception: Conversion from string ""ten""", File.ReadAllText(log).Substring(before))
+        Assert.Contains("ShowError('Error','Failed to save data')", browser.Html)
+        Assert.DoesNotMatch("id=""btnRegister""[^>]*disabled", browser.Html)
     End Sub
 
     <Fact>
