@@ -32,15 +32,12 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
     ''' </summary>
     Public Function GetSalutation()
         Dim cANewRegistrationBll As New CANewRegistrationBLL
-        Dim dtBlldata As New DataTable
-        Dim result
-        dtBlldata = cANewRegistrationBll.GetSalutationForRegistration("")
+        Dim dtBlldata As DataTable = cANewRegistrationBll.GetSalutationForRegistration("")
         cmbtitle.DataSource = dtBlldata
         cmbtitle.DataTextField = "SaAlias"
         cmbtitle.DataValueField = "SaCode"
         cmbtitle.DataBind()
-        result = ""
-        Return result
+        Return ""
     End Function
 
     Protected Sub btnRegistration_ServerClick(sender As Object, e As System.EventArgs) Handles btnRegistration.ServerClick
@@ -136,8 +133,7 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
 
 
             Dim TheaterBll As New TheaterBLL
-            Dim dt As New DataTable
-            dt = TheaterBll.ValidateDuplicatePatient(PtD)
+            Dim dt As DataTable = TheaterBll.ValidateDuplicatePatient(PtD)
 
             ' A Nothing result skips both the popup and the save. Any rows mean possible
             ' duplicates: they are shown for review instead of saving, and
@@ -149,10 +145,7 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
                     _genFun.RunScript(Me, "PopupDiv();", True)
 
                 Else
-                    Dim result = New Object
-                    result = New Object
-
-                    result = Rbll.SaveERPatient(PtD)
+                    Dim result = Rbll.SaveERPatient(PtD)
                     ' SaveERPatient returns either a String holding the new patient number or a
                     ' Boolean, where False means failure. An empty or blank string changes nothing
                     ' on the page.
@@ -239,10 +232,7 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
             PtD.mhcode = Session("HoCode")
             PtD.Ptc_Ent = "N"
 
-            Dim result = New Object
-            result = New Object
-
-            result = Rbll.SaveERPatient(PtD)
+            Dim result = Rbll.SaveERPatient(PtD)
             If TypeOf result Is String Then
                 If result.ToString().Trim().Length > 0 Then
                     hidPatNo.Value = result.ToString().Trim()
