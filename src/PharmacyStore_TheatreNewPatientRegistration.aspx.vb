@@ -23,8 +23,7 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
 
             End If
         Catch ex As Exception
-            Dim genFun As New GenFunction
-            genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
+            _genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
         End Try
     End Sub
     ''' <summary>
@@ -41,9 +40,6 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
     End Function
 
     Protected Sub btnRegistration_ServerClick(sender As Object, e As System.EventArgs) Handles btnRegistration.ServerClick
-
-        ' This local instance shadows the page-level _genFun field within this handler.
-        Dim _genFun As New GenFunction
 
         Try
 
@@ -199,8 +195,7 @@ Partial Public Class PharmacyStore_TheatreNewPatientRegistration
             txtMobile.Value = String.Empty
 
         Catch ex As Exception
-            Dim genFun As New GenFunction
-            genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
+            _genFun.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl), ex)
         End Try
     End Sub
 
