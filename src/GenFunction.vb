@@ -35,11 +35,12 @@ Public Class GenFunction
 
     ''' <summary>
     ''' Runs the script in the browser when the response arrives, after a full or an UpdatePanel
-    ''' postback. The flag chooses where it is registered: True after the form, False before its
-    ''' fields; the page's client functions wait for the page to be ready either way.
+    ''' postback. It is registered as a startup script, after the form, or else as a client script
+    ''' block, before its fields; the page's client functions wait for the page to be ready
+    ''' either way.
     ''' </summary>
-    Public Sub RunScript(page As Page, script As String, flag As Boolean)
-        If flag Then
+    Public Sub RunScript(page As Page, script As String, asStartupScript As Boolean)
+        If asStartupScript Then
             ScriptManager.RegisterStartupScript(page, page.GetType(), script, script, True)
         Else
             ScriptManager.RegisterClientScriptBlock(page, page.GetType(), script, script, True)
